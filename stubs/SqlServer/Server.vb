@@ -163,18 +163,18 @@ Module Server
         For Each row In rows
             w.Write(CByte(&HD1))
             For i = 0 To columns.Length - 1
-                If types(i) <> &HE7 AndAlso types(i) <> &HA5 Then
-                    w.Write(CByte(If(IsDBNull(row(i)), 0, 8)))
-                    If IsDBNull(row(i)) Then
-                    ElseIf types(i) = &H26 Then
-                        w.Write(Convert.ToInt64(row(i)))
-                    Else
-                        ' days since 1900 and three hundredths of a second since midnight
-                        w.Write((CDate(row(i)).Date - #1/1/1900#).Days)
-                        w.Write(CInt(CDate(row(i)).TimeOfDay.Ticks * 3 \ 100000))
-                    End If
-                ElseIf IsDBNull(row(i)) Then
-                    w.Write(ULong.MaxValue)
+                If IsDBNull(row(i)) Then
+                    ' a zero length for bigint and datetime, the PLP NULL for the others
+                    If types(i) = &H26 OrElse types(i) = &H6F Then w.Write(CByte(0)) Else w.Write(ULong.MaxValue)
+                ElseIf types(i) = &H26 Then
+                    w.Write(CByte(8))
+                    w.Write(Convert.ToInt64(row(i)))
+                ElseIf types(i) = &H6F Then
+                    ' days since 1900 and three hundredths of a second since midnight
+                    Dim time As DateTime = row(i)
+                    w.Write(CByte(8))
+                    w.Write((time.Date - #1/1/1900#).Days)
+                    w.Write(CInt(time.TimeOfDay.Ticks * 3 \ 100000))
                 Else
                     ' PLP: the whole length, one chunk, the terminator
                     Dim bytes() As Byte = If(types(i) = &HA5, row(i), Text.Encoding.Unicode.GetBytes(Convert.ToString(row(i))))
