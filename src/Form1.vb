@@ -1,5 +1,6 @@
 Public Class Form1
     Dim edk_data As New DataSet
+    Dim listedlog As Boolean
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim dbconnect As New SqlClient.SqlConnection
         Dim selectstring As String
@@ -14,7 +15,12 @@ Public Class Form1
         dbconnect.ConnectionString = txtConnstring.Text
         dbconnect.Open()
         edk_data.Tables.Clear()
-        edkdataadapter.Fill(edk_data, "EDK_Data")
+        Try
+            edkdataadapter.Fill(edk_data, "EDK_Data")
+        Finally
+            dbconnect.Close()
+        End Try
+        listedlog = RadioButton1.Checked
         ListBox1.Items.Clear()
         For i = 0 To edk_data.Tables(0).Rows.Count - 1
             ListBox1.Items.Add(edk_data.Tables(0).Rows(i).Item("rowid") & " - " & edk_data.Tables(0).Rows(i).Item("Insert_TimeStamp"))
@@ -36,9 +42,8 @@ Public Class Form1
 
         Dim dbconnect As SqlClient.SqlConnection
         Dim selectstring As String
-        ' The rowid is looked up in the table chosen now, so the option must match the one used
-        ' when listing.
-        If RadioButton1.Checked Then
+        ' The rowid is looked up in the table the entries were listed from.
+        If listedlog Then
             selectstring = "select * from edk_log where rowid = @rowid"
         Else
             selectstring = "select * from edk_data where rowid = @rowid"
@@ -52,7 +57,12 @@ Public Class Form1
         ' Clearing the tables first keeps Tables(0) as the table just filled, since Fill adds a
         ' new table when none is named "EDK_Data".
         edk_data.Tables.Clear()
-        edkdataadapter.Fill(edk_data, "EDK_Data")
+        Try
+            edkdataadapter.Fill(edk_data, "EDK_Data")
+        Finally
+            dbconnect.Close()
+        End Try
+        If edk_data.Tables(0).Rows.Count = 0 Then Exit Sub
 
         Dim datarow As DataRow
         Dim myVal() As Byte

@@ -25,13 +25,13 @@ End Class
 Public Class DatabaseTests
     Implements IDisposable
     ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    ReadOnly db As String = Path.Combine(folder, "edoka.db")
     ReadOnly server As Process
     ReadOnly form As New Form1
 
     Public Sub New()
         Dim here As String = AppDomain.CurrentDomain.BaseDirectory
         Directory.CreateDirectory(folder)
-        Dim db As String = Path.Combine(folder, "edoka.db")
         Using connection As New SqliteConnection("Data Source=" & db)
             connection.Open()
             Dim command As New SqliteCommand(File.ReadAllText(Path.Combine(here, "edoka.sql")), connection)
@@ -50,7 +50,8 @@ Public Class DatabaseTests
         probe.Stop()
         server = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1} ""{2}""", Path.Combine(here, "SqlServer.exe"), port, db)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         server.StandardOutput.ReadLine()
-        form.txtConnstring.Text = "data source=127.0.0.1," & port & ";initial catalog=edoka;user id=sa;password=test"
+        ' With a pool of one connection, a click that leaves its connection open makes the next time out.
+        form.txtConnstring.Text = "data source=127.0.0.1," & port & ";initial catalog=edoka;user id=sa;password=test;max pool size=1;connect timeout=2"
         form.TxtTempDir.Text = folder
         form.txtMaNr.Text = "7"
         form.RadioButton1.Checked = True
@@ -85,5 +86,19 @@ Public Class DatabaseTests
         Click(form.ListBox1)
         Assert.Equal("<edk>first</edk>", File.ReadAllText(Path.Combine(folder, "edkfile.txt")))
         Assert.Equal("<edk>first</edk>", form.RichTextBox1.Text)
+        ' The entry is read from the table it was listed from, whichever option is chosen now.
+        form.RadioButton2.Checked = True
+        form.ListBox1.SelectedIndex = 0
+        Click(form.ListBox1)
+        Assert.Equal("<edk>second</edk>", form.RichTextBox1.Text)
+        ' An entry deleted since it was listed changes nothing.
+        Using connection As New SqliteConnection("Data Source=" & db)
+            connection.Open()
+            Dim command As New SqliteCommand("delete from edk_log where rowid = 1", connection)
+            command.ExecuteNonQuery()
+        End Using
+        form.ListBox1.SelectedIndex = 1
+        Click(form.ListBox1)
+        Assert.Equal("<edk>second</edk>", form.RichTextBox1.Text)
     End Sub
 End Class

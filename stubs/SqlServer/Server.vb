@@ -13,7 +13,7 @@ Module Server
         listener.Start()
         Console.WriteLine("Listening on 127.0.0.1," & args(0))
         Do
-            ' The program never closes its connections, so each one is served on its own thread.
+            ' Pooled connections stay open, so each one is served on its own thread.
             Dim worker As New Threading.Thread(AddressOf Serve)
             worker.Start(listener.AcceptTcpClient().GetStream())
         Loop
