@@ -75,7 +75,7 @@ Public Class Form1
         Dim fr As IO.FileStream
         ' FileMode.Create overwrites the file on each click.
         fr = New IO.FileStream(TxtTempDir.Text & "\edkfile.txt", IO.FileMode.Create, IO.FileAccess.Write)
-        fr.Write(myVal, 0, CInt(l + 1))
+        fr.Write(myVal, 0, l + 1)
         fr.Close()
         fr = Nothing
         edkdataadapter = Nothing
